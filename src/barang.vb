@@ -1,0 +1,144 @@
+Imports System.Data.SqlClient
+
+Public Class barang
+
+    Private simpan, edit, hapus
+    Public objmd As New SqlCommand()
+    Sub clear()
+        ' The code holds year, day, month, minute and second but no hour, and M, m and s are not
+        ' zero-padded, so it runs from 8 to 14 characters; year 24, day 05, month 3, minute 7,
+        ' second 9 gives BR2405379.
+        txtKode.Text = "BR" & Date.Now.ToString("yddMms")
+        txtKode.Enabled = False
+        txtNama.Text = ""
+        txtStok.Text = ""
+        txtHarga.Text = ""
+        txtHarga.Text = ""
+        txtNama.Focus()
+    End Sub
+
+    Public Sub RunSql(ByVal sql As String)
+        Try
+            ' RunSql sends whatever parameters are already on objmd, so each caller clears and
+            ' adds its own before calling.
+            With objmd
+                .Connection = koneksi.connect
+                .CommandType = CommandType.Text
+                .CommandText = sql
+                .ExecuteNonQuery()
+                .Dispose()
+            End With
+        Catch ex As Exception
+            ' Errors are only shown here; the caller carries on as if the statement ran.
+            MsgBox(ex.Message)
+        End Try
+    End Sub
+    Sub ViewData()
+        koneksi.OpenDB()
+        koneksi.DA = New SqlDataAdapter("Select * From tb_barang", koneksi.connect)
+        koneksi.DS = New DataSet
+        koneksi.DS.Clear()
+        koneksi.DA.Fill(koneksi.DS, "brg")
+        dataGridView1.DataSource = (koneksi.DS.Tables("brg"))
+        ' Headers are set by position, so the first four columns of tb_barang must be code, name,
+        ' stock and price in that order.
+        dataGridView1.Columns(0).HeaderText = "Kode Barang"
+        dataGridView1.Columns(1).HeaderText = "Nama Barang"
+        dataGridView1.Columns(2).HeaderText = "Stok"
+        dataGridView1.Columns(3).HeaderText = "Harga"
+        dataGridView1.Refresh()
+
+    End Sub
+    Private Sub DataGridView1_CellMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles dataGridView1.CellMouseClick
+        Dim i As Integer
+        i = dataGridView1.CurrentRow.Index
+        ' A DBNull cell leaves that field's previous text in place.
+        If Not IsDBNull(dataGridView1(0, i).Value) Then txtKode.Text = dataGridView1(0, i).Value
+        If Not IsDBNull(dataGridView1(1, i).Value) Then txtNama.Text = dataGridView1(1, i).Value
+        If Not IsDBNull(dataGridView1(2, i).Value) Then txtStok.Text = dataGridView1(2, i).Value
+        If Not IsDBNull(dataGridView1(3, i).Value) Then txtHarga.Text = dataGridView1(3, i).Value
+
+        ' Save stays off while an existing row is loaded, so its code is not inserted again; only
+        ' Ubah and Hapus turn it back on, not Reset.
+        txtKode.Enabled = False
+        bsimpan.Enabled = False
+    End Sub
+
+    Private Sub barang_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        clear()
+        ViewData()
+    End Sub
+
+    Private Sub bSimpan_Click(sender As Object, e As EventArgs) Handles bsimpan.Click
+        ' With no column list, the four values must follow the table's column order.
+        simpan = "INSERT INTO tb_barang VALUES (@kode,@nama,@stok,@harga)"
+        If txtKode.Text = "" Or txtNama.Text = "" Or txtHarga.Text = "" Or txtStok.Text = "" Then
+            MsgBox("Data Tidak Boleh Ada Yang Kosong")
+        Else
+            objmd.Parameters.Clear()
+            objmd.Parameters.AddWithValue("@kode", txtKode.Text)
+            objmd.Parameters.AddWithValue("@nama", txtNama.Text)
+            ' Stock and price go as text; SQL Server converts them, and a non-numeric entry
+            ' surfaces as the message shown by RunSql.
+            objmd.Parameters.AddWithValue("@stok", txtStok.Text)
+            objmd.Parameters.AddWithValue("@harga", txtHarga.Text)
+            RunSql(simpan)
+            MsgBox("Berhasil di daftarkan")
+
+        End If
+        clear()
+        ViewData()
+    End Sub
+
+    Private Sub bUbah_Click(sender As Object, e As EventArgs) Handles bubah.Click
+        If txtKode.Text = "" Or txtNama.Text = "" Or txtHarga.Text = "" Or txtStok.Text = "" Then
+            MsgBox("Pilih data yang akan diupdate", MsgBoxStyle.Critical)
+        Else
+            If txtKode.Text = "" Or txtNama.Text = "" Or txtHarga.Text = "" Or txtStok.Text = "" Then
+                MsgBox("Semua data harus terisi", MsgBoxStyle.Critical)
+            Else
+                Dim dialog As Byte = MsgBox("Apakah anda yakin ingin mengupdate data" & vbCrLf & "dengan Kode Barang : " & txtKode.Text & " ?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question)
+                If dialog = DialogResult.Yes Then
+                    edit = "update tb_barang SET barang =@nama,stok=@stok, harga=@harga where kd_barang=@kode"
+                    objmd.Parameters.Clear()
+                    objmd.Parameters.AddWithValue("@nama", txtNama.Text)
+                    objmd.Parameters.AddWithValue("@stok", txtStok.Text)
+                    objmd.Parameters.AddWithValue("@harga", txtHarga.Text)
+                    objmd.Parameters.AddWithValue("@kode", txtKode.Text)
+                    MsgBox("Data berhasil diupdate")
+                    RunSql(edit)
+                    clear()
+                    ViewData()
+                End If
+            End If
+        End If
+
+        bsimpan.Enabled = True
+    End Sub
+
+    Private Sub bHapus_Click(sender As Object, e As EventArgs) Handles bHapus.Click
+
+        If txtKode.Text = "" Or txtNama.Text = "" Or txtHarga.Text = "" Or txtStok.Text = "" Then
+
+            MsgBox("Pilih data lain yang akan dihapus", MsgBoxStyle.Critical)
+
+        Else
+            Dim dialog As Byte = MsgBox("Apakah anda yakin ingin menghapus data" & vbCrLf & "dengan Kode Barang : " & txtKode.Text & " ?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question)
+            If dialog = DialogResult.Yes Then
+                hapus = "delete from tb_barang where kd_barang=@kode"
+                objmd.Parameters.Clear()
+                objmd.Parameters.AddWithValue("@kode", txtKode.Text)
+                MsgBox("Data berhasil terhapus")
+                RunSql(hapus)
+                clear()
+                ViewData()
+            End If
+        End If
+
+        bsimpan.Enabled = True
+    End Sub
+
+    Private Sub bReset_Click(sender As Object, e As EventArgs) Handles bReset.Click
+        clear()
+    End Sub
+End Class
