@@ -140,6 +140,7 @@ Partial Class barang
         '
         'dataGridView1
         '
+        Me.dataGridView1.AllowUserToAddRows = False
         Me.dataGridView1.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
         Me.dataGridView1.AutoSizeRowsMode = System.Windows.Forms.DataGridViewAutoSizeRowsMode.AllCells
         Me.dataGridView1.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
