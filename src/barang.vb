@@ -141,4 +141,17 @@ Public Class barang
     Private Sub bReset_Click(sender As Object, e As EventArgs) Handles bReset.Click
         clear()
     End Sub
+
+    Private Sub txtPencarian_TextChanged(sender As Object, e As EventArgs) Handles txtPencarian.TextChanged
+        koneksi.OpenDB()
+        koneksi.DA = New SqlDataAdapter("Select * From tb_barang where kd_barang like @cari or barang like @cari", koneksi.connect)
+        koneksi.DA.SelectCommand.Parameters.AddWithValue("@cari", "%" & txtPencarian.Text & "%")
+        koneksi.DS = New DataSet
+        koneksi.DA.Fill(koneksi.DS, "brg")
+        dataGridView1.DataSource = (koneksi.DS.Tables("brg"))
+        dataGridView1.Columns(0).HeaderText = "Kode Barang"
+        dataGridView1.Columns(1).HeaderText = "Nama Barang"
+        dataGridView1.Columns(2).HeaderText = "Stok"
+        dataGridView1.Columns(3).HeaderText = "Harga"
+    End Sub
 End Class
