@@ -5,10 +5,9 @@ Public Class barang
     Private simpan, edit, hapus
     Public objmd As New SqlCommand()
     Sub clear()
-        ' The code holds year, day, month, minute and second but no hour, and M, m and s are not
-        ' zero-padded, so it runs from 8 to 14 characters; year 24, day 05, month 3, minute 7,
-        ' second 9 gives BR2405379.
-        txtKode.Text = "BR" & Date.Now.ToString("yddMms")
+        ' The code holds year, day, month, hour, minute and second, two digits each, so it is always
+        ' 14 characters; year 24, day 05, month 3, hour 13, minute 7, second 9 gives BR240503130709.
+        txtKode.Text = "BR" & Date.Now.ToString("yyddMMHHmmss")
         txtKode.Enabled = False
         txtNama.Text = ""
         txtStok.Text = ""

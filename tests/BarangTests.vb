@@ -115,7 +115,7 @@ Public Class BarangTests
     End Sub
 
     Private Shared Function Code() As String
-        Return "BR" & Date.Now.ToString("yddMms")
+        Return "BR" & Date.Now.ToString("yyddMMHHmmss")
     End Function
 
     ' Runs SQL on a connection of its own, with the values as @p0, @p1, ...
