@@ -16,7 +16,7 @@ Public Class barang
         txtNama.Focus()
     End Sub
 
-    Public Sub RunSql(ByVal sql As String)
+    Public Function RunSql(ByVal sql As String) As Boolean
         Try
             ' RunSql sends whatever parameters are already on objmd, so each caller clears and
             ' adds its own before calling.
@@ -27,11 +27,13 @@ Public Class barang
                 .ExecuteNonQuery()
                 .Dispose()
             End With
+            Return True
         Catch ex As Exception
-            ' Errors are only shown here; the caller carries on as if the statement ran.
+            ' Errors are shown here; False tells the caller that the statement did not run.
             MsgBox(ex.Message)
+            Return False
         End Try
-    End Sub
+    End Function
     Sub ViewData()
         koneksi.OpenDB()
         koneksi.DA = New SqlDataAdapter("Select * From tb_barang", koneksi.connect)
@@ -81,12 +83,13 @@ Public Class barang
             ' surfaces as the message shown by RunSql.
             objmd.Parameters.AddWithValue("@stok", txtStok.Text)
             objmd.Parameters.AddWithValue("@harga", txtHarga.Text)
-            RunSql(simpan)
-            MsgBox("Berhasil di daftarkan")
+            If RunSql(simpan) Then
+                MsgBox("Berhasil di daftarkan")
+                clear()
+                ViewData()
+            End If
 
         End If
-        clear()
-        ViewData()
     End Sub
 
     Private Sub bUbah_Click(sender As Object, e As EventArgs) Handles bubah.Click
@@ -104,10 +107,11 @@ Public Class barang
                     objmd.Parameters.AddWithValue("@stok", txtStok.Text)
                     objmd.Parameters.AddWithValue("@harga", txtHarga.Text)
                     objmd.Parameters.AddWithValue("@kode", txtKode.Text)
-                    MsgBox("Data berhasil diupdate")
-                    RunSql(edit)
-                    clear()
-                    ViewData()
+                    If RunSql(edit) Then
+                        MsgBox("Data berhasil diupdate")
+                        clear()
+                        ViewData()
+                    End If
                 End If
             End If
         End If
@@ -127,10 +131,11 @@ Public Class barang
                 hapus = "delete from tb_barang where kd_barang=@kode"
                 objmd.Parameters.Clear()
                 objmd.Parameters.AddWithValue("@kode", txtKode.Text)
-                MsgBox("Data berhasil terhapus")
-                RunSql(hapus)
-                clear()
-                ViewData()
+                If RunSql(hapus) Then
+                    MsgBox("Data berhasil terhapus")
+                    clear()
+                    ViewData()
+                End If
             End If
         End If
 

@@ -40,7 +40,8 @@ Public Class BarangTests
             Fill(form, "Uji Kosong", "", "3000")
             Assert.Equal({"Data Tidak Boleh Ada Yang Kosong"}, Answer("OK", AddressOf simpan.PerformClick))
             Fill(form, "Uji Huruf", "abc", "3000")
-            Assert.Contains("invalid input syntax for type integer: ""abc""", Answer("OK", AddressOf simpan.PerformClick)(0))
+            Assert.Contains("invalid input syntax for type integer: ""abc""", Assert.Single(Answer("OK", AddressOf simpan.PerformClick)))
+            Assert.Equal({"Uji Huruf", "abc", "3000"}, Fields(form).Skip(1))
             Assert.Equal(2, Sql("SELECT * FROM tb_barang WHERE barang LIKE @p0", "Uji %").Rows.Count)
         End Using
     End Sub
