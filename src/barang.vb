@@ -59,8 +59,8 @@ Public Class barang
         If Not IsDBNull(dataGridView1(2, i).Value) Then txtStok.Text = dataGridView1(2, i).Value
         If Not IsDBNull(dataGridView1(3, i).Value) Then txtHarga.Text = dataGridView1(3, i).Value
 
-        ' Save stays off while an existing row is loaded, so its code is not inserted again; only
-        ' Ubah and Hapus turn it back on, not Reset.
+        ' Save stays off while an existing row is loaded, so its code is not inserted again; Ubah,
+        ' Hapus and Reset turn it back on.
         txtKode.Enabled = False
         bsimpan.Enabled = False
     End Sub
@@ -144,6 +144,7 @@ Public Class barang
 
     Private Sub bReset_Click(sender As Object, e As EventArgs) Handles bReset.Click
         clear()
+        bsimpan.Enabled = True
     End Sub
 
     Private Sub txtPencarian_TextChanged(sender As Object, e As EventArgs) Handles txtPencarian.TextChanged

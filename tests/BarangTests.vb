@@ -95,6 +95,7 @@ Public Class BarangTests
             Dim after = Fields(form)
             Assert.Contains(after(0), {before, Code()})
             Assert.Equal({"", "", ""}, after.Skip(1))
+            Assert.True(Find(Of Button)(form, "bsimpan").Enabled)
         End Using
     End Sub
 
