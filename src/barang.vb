@@ -40,7 +40,7 @@ Public Class barang
         koneksi.DS = New DataSet
         koneksi.DS.Clear()
         koneksi.DA.Fill(koneksi.DS, "brg")
-        dataGridView1.DataSource = (koneksi.DS.Tables("brg"))
+        dataGridView1.DataSource = koneksi.DS.Tables("brg")
         ' Headers are set by position, so the first four columns of tb_barang must be code, name,
         ' stock and price in that order.
         dataGridView1.Columns(0).HeaderText = "Kode Barang"
@@ -153,7 +153,7 @@ Public Class barang
         koneksi.DA.SelectCommand.Parameters.AddWithValue("@cari", "%" & txtPencarian.Text & "%")
         koneksi.DS = New DataSet
         koneksi.DA.Fill(koneksi.DS, "brg")
-        dataGridView1.DataSource = (koneksi.DS.Tables("brg"))
+        dataGridView1.DataSource = koneksi.DS.Tables("brg")
         dataGridView1.Columns(0).HeaderText = "Kode Barang"
         dataGridView1.Columns(1).HeaderText = "Nama Barang"
         dataGridView1.Columns(2).HeaderText = "Stok"
