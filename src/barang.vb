@@ -12,7 +12,6 @@ Public Class barang
         txtNama.Text = ""
         txtStok.Text = ""
         txtHarga.Text = ""
-        txtHarga.Text = ""
         txtNama.Focus()
     End Sub
 
